@@ -1,0 +1,119 @@
+Imports System.Net.Sockets
+Imports System.IO
+Imports System.Text
+
+Public Class TcpConnection
+    Implements IDisposable
+
+    Private dataMgr As DataManager
+
+    Public Sub New(dataMgr As DataManager)
+        Me.dataMgr = dataMgr
+    End Sub
+
+    '-------------------------------------------------------------------------------
+    '   機能：データを送信する
+    '   引数：[IN]送受信に用いるストリーム
+    '         [IN]送信するデータ
+    '   戻値：なし
+    '-------------------------------------------------------------------------------
+    Public Sub SendData(netStream As NetworkStream, sendMsg As String)
+
+        'ネットワークストリームに送るデータ
+        'データから送信するバイト列を取得
+        Dim sendBytes As Byte() = GetEncoding().GetBytes(sendMsg)
+
+        netStream.Write(sendBytes, 0, sendBytes.Length)
+
+        Console.WriteLine("次のデータを送信しました。")
+        Console.WriteLine(sendMsg)
+
+    End Sub
+
+    '-------------------------------------------------------------------------------
+    '   機能：相手からのデータを受信する
+    '   引数：[IN]送受信に用いるストリーム
+    '   戻値：受信したデータ
+    '-------------------------------------------------------------------------------
+    Public Function RcvData(netStream As NetworkStream) As String
+
+        Dim resMsg As String = ""
+
+        'データを受信する
+        'MemoryStreamオブジェクトを作成
+        Dim ms As New MemoryStream()
+        Dim resBytes As Byte() = New Byte(256) {}
+
+        Try
+            Do
+                'ネットワークストリームからデータを受信　resBytesに受信バイト列がコピーされ、受信バイト数を返す
+                Dim resSize As Integer = netStream.Read(resBytes, 0, resBytes.Length)
+                '受信バイト数が0のときは接続先が切断した
+                If resSize = 0 Then
+                    Console.WriteLine("接続先が切断しました。データを受信できませんでした。")
+                    Me.dataMgr.MsgBoxOk("主装置に接続できません。" & vbCrLf & _
+                                        "主装置との接続状態を確認してください。", "クリックツーコール")
+                    Console.ReadLine()
+                    Return resMsg
+                End If
+                'resBytesから受信した部分のバイト列をMemoryStreamにコピー
+                ms.Write(resBytes, 0, resSize)
+                'すべて受信するまでループ
+                '.DataAvailableプロパティや.Availableプロパティは、
+                'まだ受信していないデータがある場合、Trueになる
+            Loop While netStream.DataAvailable
+
+            'MemoryStreamから受信したデータを取得し、文字列に変換
+            Dim resMsg2 As String = GetEncoding().GetString(ms.ToArray)
+            resMsg = resMsg2
+
+        Catch ex As Exception
+            Me.dataMgr.MsgBoxOk("主装置に接続できません。" & vbCrLf & _
+                                "主装置との接続状態を確認してください。", "クリックツーコール")
+            resMsg = ""
+        Finally
+            'MemoryStreamを閉じる
+            ms.Close()
+            ms = Nothing
+
+            Console.WriteLine("次のデータを受信しました。")
+        End Try
+
+        Return resMsg
+
+    End Function
+
+    '-------------------------------------------------------------------------------
+    '   機能：エンコード情報を貰う
+    '   引数：無し
+    '   戻値：エンコード情報
+    '-------------------------------------------------------------------------------
+    Private Function GetEncoding() As Encoding
+
+        Dim enc As Encoding = Encoding.UTF8
+
+        Return enc
+
+    End Function
+
+#Region " IDisposable Support "
+
+    Private disposedValue As Boolean = False        ' 重複する呼び出しを検出するには
+
+    ' IDisposable
+    Protected Overridable Sub Dispose(ByVal disposing As Boolean)
+        If Not Me.disposedValue Then
+            If disposing Then
+            End If
+        End If
+        Me.disposedValue = True
+    End Sub
+
+    Public Sub Dispose() Implements IDisposable.Dispose
+        Dispose(True)
+        GC.SuppressFinalize(Me)
+    End Sub
+
+#End Region
+
+End Class
