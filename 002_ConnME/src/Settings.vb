@@ -1,7 +1,7 @@
 Public Class Settings
 
     Public Property IpAddr As String
-    Public Property Port As Integer
+    Public Property Port As Integer = 53000
     Public Property User As UserInfo
 
     Structure UserInfo
