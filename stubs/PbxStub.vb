@@ -33,13 +33,13 @@ Module PbxStub
                 Dim stream As NetworkStream = client.GetStream()
                 Dim caller As IPAddress = CType(client.Client.RemoteEndPoint, IPEndPoint).Address
                 Dim request As String = ReadMessage(stream)
-                Dim notice As String = Nothing
-                Dim reply As String = Answer(request, notice)
+                Dim noticeFor As String = Nothing
+                Dim reply As String = Answer(request, noticeFor)
                 Dim bytes As Byte() = Encoding.UTF8.GetBytes(reply)
                 stream.Write(bytes, 0, bytes.Length)
                 client.Close()
-                If notice IsNot Nothing Then
-                    SendNotice(caller, notice)
+                If noticeFor IsNot Nothing Then
+                    SendNotice(caller, noticeFor)
                 End If
             End Using
         Loop
@@ -69,8 +69,8 @@ Module PbxStub
         Return Encoding.UTF8.GetString(data.ToArray())
     End Function
 
-    '要求に応答を返す。ClickToCallの時は通知も作る
-    Private Function Answer(ByVal request As String, ByRef notice As String) As String
+    '要求に応答を返す。ClickToCallの時は通知するCltIdも返す
+    Private Function Answer(ByVal request As String, ByRef noticeFor As String) As String
         Dim headerEnd As Integer = request.IndexOf(vbCrLf & vbCrLf)
         Dim header As String = request.Substring(0, Math.Max(headerEnd, 0))
         Dim doc As New XmlDocument()
@@ -104,8 +104,7 @@ Module PbxStub
                     Console.WriteLine("login from " & extension & ": refused, all " & maxSessions & " sessions in use")
                     Return Reply(kind, item, "", "2")
                 End If
-                lastId += 1
-                cltId = lastId.ToString()
+                cltId = NextId()
                 sessions(cltId) = Integer.Parse(Value(doc, "Port"))
                 Console.WriteLine("login from " & extension & ": CltId " & cltId & ", notices to port " & sessions(cltId))
                 Return Reply(kind, item, cltId, "0")
@@ -119,8 +118,7 @@ Module PbxStub
                 Console.WriteLine("click-to-call from " & Value(doc, "OgDial", 0) & " (kind " & Value(doc, "OgDialKind", 0) & ") to " & _
                                   Value(doc, "OgDial", 1) & " (kind " & Value(doc, "OgDialKind", 1) & "), voice " & media(0).InnerText & _
                                   ", image " & media(1).InnerText)
-                notice = "<Root><MsgHead><MsgType>Notice</MsgType><ServKind>Call</ServKind><ServItem>ClickToCall</ServItem>" & _
-                         "<CltId>" & cltId & "</CltId><EvtId>" & NextEvtId() & "</EvtId><Result>0</Result></MsgHead></Root>"
+                noticeFor = cltId
                 Return Reply(kind, item, cltId, "0")
 
             Case "Logout"
@@ -137,10 +135,10 @@ Module PbxStub
     End Function
 
     '通知を要求元のアドレスのログイン時のポートへ送る
-    Private Sub SendNotice(ByVal address As IPAddress, ByVal notice As String)
-        Dim doc As New XmlDocument()
-        doc.LoadXml(notice)
-        Dim port As Integer = sessions(Value(doc, "CltId"))
+    Private Sub SendNotice(ByVal address As IPAddress, ByVal cltId As String)
+        Dim port As Integer = sessions(cltId)
+        Dim notice As String = "<Root><MsgHead><MsgType>Notice</MsgType><ServKind>Call</ServKind><ServItem>ClickToCall</ServItem>" & _
+                               "<CltId>" & cltId & "</CltId><EvtId>" & NextId() & "</EvtId><Result>0</Result></MsgHead></Root>"
         Dim body As Byte() = Encoding.UTF8.GetBytes(notice)
         Dim msg As Byte() = Encoding.UTF8.GetBytes("POST /notice HTTP/1.0" & vbCrLf & "Content-Type: application/xml" & vbCrLf & _
                                                    "Content-Length: " & body.Length & vbCrLf & vbCrLf & notice)
@@ -167,13 +165,14 @@ Module PbxStub
 
     Private Function Reply(ByVal kind As String, ByVal item As String, ByVal cltId As String, ByVal result As String) As String
         Dim xml As String = "<Root><MsgHead><MsgType>Response</MsgType><ServKind>" & kind & "</ServKind><ServItem>" & item & _
-                            "</ServItem><CltId>" & cltId & "</CltId><EvtId>" & NextEvtId() & "</EvtId><Result>" & result & _
+                            "</ServItem><CltId>" & cltId & "</CltId><EvtId>" & NextId() & "</EvtId><Result>" & result & _
                             "</Result></MsgHead></Root>"
         Return "HTTP/1.0 200 OK" & vbCrLf & "Content-Type: application/xml" & vbCrLf & _
                "Content-Length: " & Encoding.UTF8.GetByteCount(xml) & vbCrLf & vbCrLf & xml
     End Function
 
-    Private Function NextEvtId() As String
+    'CltIdとEvtIdに使う通し番号
+    Private Function NextId() As String
         lastId += 1
         Return lastId.ToString()
     End Function
