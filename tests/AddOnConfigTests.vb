@@ -35,14 +35,14 @@ Public Class AddOnConfigTests
         Ui.Run(Sub() AppMain.Main({}),
                Sub(f)
                    Dim digits As TextBox = Ui.Find(Of TextBox)(f, "TxtMinDigit")
-                   For Each value In {"", "0", "33"}
+                   For Each value In {"", "0", "33", "1a"}
                        digits.Text = value
                        seen.Add(Ui.Click(f, "BtnOk") & " @" & f.ActiveControl.Name)
                    Next
                    digits.Text = "32"
                    Ui.Click(f, "BtnOk")
                End Sub)
-        Assert.Equal({"", "0", "33"}.Select(Function(v) TITLE & "設定内容を確認してください。 @TxtMinDigit"), seen)
+        Assert.Equal({"", "0", "33", "1a"}.Select(Function(v) TITLE & "設定内容を確認してください。 @TxtMinDigit"), seen)
         Assert.Equal("32", Saved("ToDialMinDigit"))
 
         ' 元に戻す shows the saved value again, and キャンセル leaves the file as it is.

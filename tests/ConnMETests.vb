@@ -68,6 +68,50 @@ Public Class ConnMETests
         Assert.Equal({title & DataManager.MSG_CONN_ERROR}, CallPbx())
     End Sub
 
+    ''' <summary>
+    ''' A PBX that asks for no Digest answer, sends each reply in two pieces 300 ms apart and, after the
+    ''' click-to-call, a notice without XML: the call still goes through, with no message.
+    ''' </summary>
+    <Fact>
+    Public Sub RepliesInPiecesWithoutChallengeAndABareNoticeStillCall()
+        WriteConnME("1234")
+        Dim seen As New List(Of String)
+        Dim listener As New TcpListener(IPAddress.Loopback, 53000)
+        listener.Start()
+        Dim fake As New Thread(
+            Sub()
+                Dim buf(4095) As Byte
+                Try
+                    Do
+                        Using client As TcpClient = listener.AcceptTcpClient()
+                            Dim stream As NetworkStream = client.GetStream()
+                            Dim item As String = Regex.Match(Encoding.UTF8.GetString(buf, 0, stream.Read(buf, 0, buf.Length)), "<ServItem>(\w+)<").Groups(1).Value
+                            seen.Add(item)
+                            Dim xml As String = "<Root><MsgHead><CltId>5</CltId><EvtId>6</EvtId><Result>0</Result></MsgHead></Root>"
+                            Dim head As String = "HTTP/1.0 200 OK" & vbCrLf & "Content-Length: " & xml.Length & vbCrLf & vbCrLf
+                            stream.Write(Encoding.UTF8.GetBytes(head), 0, head.Length)
+                            Thread.Sleep(300)
+                            stream.Write(Encoding.UTF8.GetBytes(xml), 0, xml.Length)
+                            If item = "ClickToCall" Then
+                                Using notice As New TcpClient("127.0.0.1", 53001)
+                                    Dim bare As Byte() = Encoding.UTF8.GetBytes("POST /notice HTTP/1.0" & vbCrLf & vbCrLf)
+                                    notice.GetStream().Write(bare, 0, bare.Length)
+                                    seen.Add("notice: " & Encoding.UTF8.GetString(buf, 0, notice.GetStream().Read(buf, 0, buf.Length)))
+                                End Using
+                            End If
+                        End Using
+                    Loop
+                Catch ex As SocketException
+                End Try
+            End Sub) With {.IsBackground = True}
+        fake.Start()
+
+        Dim msgs As List(Of String) = CallPbx()
+        listener.Stop()
+        Assert.Empty(msgs)
+        Assert.Equal({"Login", "Login", "ClickToCall", "notice: HTTP/1.0 200 OK", "Logout"}, seen)
+    End Sub
+
     <Fact>
     Public Sub SecondStartOrUnreadableSettingsEnd()
         Using m As New Mutex(False, "ConnME")
@@ -83,11 +127,13 @@ Public Class ConnMETests
     <Fact>
     Public Sub SettingsDialogStartsAt53000AndSavesWhatIsTyped()
         Dim shown As String = Nothing
+        Dim untouched As String = Nothing
         Dim noPin As String = Nothing
         Dim saved As String = Nothing
         Ui.Run(Sub() AppManager.Main({}),
                Sub(f)
                    shown = String.Join("|", {"TxtIp1", "TxtPort", "TxtId", "TxtPw"}.Select(Function(n) Ui.Find(Of TextBox)(f, n).Text))
+                   untouched = Ui.Click(f, "BtnOk") & " @" & f.ActiveControl.Name
                    For Each box In {"TxtIp1=127", "TxtIp2=0", "TxtIp3=0", "TxtIp4=1", "TxtId=1001"}
                        Ui.Find(Of TextBox)(f, box.Split("="c)(0)).Text = box.Split("="c)(1)
                    Next
@@ -97,6 +143,8 @@ Public Class ConnMETests
                End Sub)
 
         Assert.Equal("|53000||", shown)
+        ' The IP boxes that nobody entered are checked on OK too.
+        Assert.Equal("主装置通信設定: 設定内容を確認してください。 @TxtIp1", untouched)
         ' Mono reports the empty PIN on loading already, so the message is the general one there.
         Assert.Matches("^主装置通信設定: (利用電話機の暗証番号を入力してください|設定内容を確認してください)。 @TxtPw$", noPin)
         Assert.Equal("主装置通信設定: 設定は成功しました。", saved)
@@ -113,7 +161,7 @@ Public Class ConnMETests
         Dim afterReset As String = Nothing
         Ui.Run(Sub() AppManager.Main({}),
                Sub(f)
-                   For Each bad In {"TxtIp2=", "TxtIp3=256", "TxtPort=1024", "TxtId=", "TxtPw=123"}
+                   For Each bad In {"TxtIp2=", "TxtIp3=256", "TxtIp4=1a", "TxtPort=1024", "TxtPort=53a", "TxtId=", "TxtPw=123"}
                        Ui.Find(Of TextBox)(f, bad.Split("="c)(0)).Text = bad.Split("="c)(1)
                        seen.Add(Ui.Click(f, "BtnOk") & " @" & f.ActiveControl.Name)
                        Ui.Click(f, "BtnReset")
@@ -125,7 +173,7 @@ Public Class ConnMETests
                    Ui.Click(f, "BtnCancel")
                End Sub)
 
-        Assert.Equal({"TxtIp2", "TxtIp3", "TxtPort", "TxtId", "TxtPw"}.Select(Function(n) "主装置通信設定: 設定内容を確認してください。 @" & n), seen)
+        Assert.Equal({"TxtIp2", "TxtIp3", "TxtIp4", "TxtPort", "TxtPort", "TxtId", "TxtPw"}.Select(Function(n) "主装置通信設定: 設定内容を確認してください。 @" & n), seen)
         Assert.Equal("1001", afterReset)
         Assert.Equal(before, File.ReadAllText(Ui.SettingsFile("settingsConnME.config")))
     End Sub

@@ -295,8 +295,12 @@ Public Class Form
     Private Function ChkInput()
         Dim ret As Boolean = False
 
-        ' The flags come from the TextChanged and Validating checks. The empty checks below cover
-        ' Id and PIN boxes whose checks never ran, so their flags are still False from load.
+        ' The flags come from the TextChanged and Validating checks. An IP box that DispData left
+        ' empty and nobody entered was never checked, so the four IP boxes are checked here again.
+        ' The empty checks below cover Id and PIN boxes whose checks never ran.
+        For i = 0 To 3
+            ChkInputIp(i)
+        Next
         If (ChkIpInputErr(isIpErr) = True) Or (isPortErr = True) Or (isIdErr = True) Or (isPwErr = True) Then
             dataMgr.MsgBoxErr(ERROR_SETTING, "主装置通信設定")
             ret = True
@@ -351,12 +355,15 @@ Public Class Form
     ''' <param name="index">IPアドレスのindex</param>
     ''' <remarks></remarks>
     Private Sub ChkInputIp(ByVal index As Integer)
+        Dim value As Integer
+
         If Len(txt_Ip(index).Text.Trim) = 0 Then
             ' All four octets share one error icon on LblIp4. LblIp4 is the framed label drawn
             ' behind the four borderless octet boxes.
             ErrorProvider.SetError(LblIp4, ERROR_INPUT)
             isIpErr(index) = True
-        ElseIf (IP_MIN > Integer.Parse(txt_Ip(index).Text)) Or (Integer.Parse(txt_Ip(index).Text) > IP_MAX) Then
+        ElseIf Not Integer.TryParse(txt_Ip(index).Text, value) OrElse (IP_MIN > value) Or (value > IP_MAX) Then
+            ' Text that is not a number, such as pasted letters, counts as out of range.
             ErrorProvider.SetError(LblIp4, ERROR_OUTSIDE)
             isIpErr(index) = True
         Else
@@ -375,10 +382,12 @@ Public Class Form
     ''' </summary>
     ''' <remarks></remarks>
     Private Sub ChkInputPort()
+        Dim value As Integer
+
         If Len(TxtPort.Text.Trim) = 0 Then
             ErrorProvider.SetError(TxtPort, ERROR_INPUT)
             isPortErr = True
-        ElseIf (PORT_MIN > Integer.Parse(TxtPort.Text)) Or (Integer.Parse(TxtPort.Text) > PORT_MAX) Then
+        ElseIf Not Integer.TryParse(TxtPort.Text, value) OrElse (PORT_MIN > value) Or (value > PORT_MAX) Then
             ErrorProvider.SetError(TxtPort, ERROR_OUTSIDE)
             isPortErr = True
         Else

@@ -98,6 +98,10 @@ Public Class HttpHeaderManager
         '認証データを作成するには事前にサーバーから返却される "WWW-Authenticate: "にて
         'METHOD、REALM,NONCEが送信されてきたら、文字列の解析が必要
         wwwAuthIndex = loginResMsg.IndexOf("WWW-Authenticate: ")
+        '認証要求がなければ認証データなし
+        If wwwAuthIndex = -1 Then
+            Return digestStr
+        End If
         wwwAuthHeadVal = loginResMsg.Substring(wwwAuthIndex, loginResMsg.Length - wwwAuthIndex)
         wwwAuthCrlfIndex = wwwAuthHeadVal.IndexOf(vbCrLf)
         wwwAuthHead = wwwAuthHeadVal.Substring("WWW-Authenticate: ".Length, wwwAuthCrlfIndex - "WWW-Authenticate: ".Length)
@@ -140,13 +144,13 @@ Public Class HttpHeaderManager
     End Function
 
     '-------------------------------------------------------------------------------
-    '   機能：エンコード情報を貰う
+    '   機能：エンコード情報を貰う（HTTPヘッダとXMLデータで宣言するShift-JIS）
     '   引数：無し
     '   戻値：エンコード情報
     '-------------------------------------------------------------------------------
     Private Function GetEncoding() As Encoding
 
-        Dim enc As Encoding = Encoding.UTF8
+        Dim enc As Encoding = Encoding.GetEncoding("Shift_JIS")
         Return enc
 
     End Function
@@ -327,6 +331,7 @@ Public Class HttpHeaderManager
         digestData = sbChk.ToString()
 
         sbChk = Nothing
+        MD5.Dispose()
         MD5 = Nothing
 
         Return digestData

@@ -222,6 +222,10 @@ Public Class HttpServer
         Dim splitPos As Integer
 
         splitPos = rcvMsg.IndexOf(vbCrLf & vbCrLf & "<")
+        'XMLデータがなければ分けない（XMLデータは空のまま）
+        If splitPos = -1 Then
+            Exit Sub
+        End If
 
         httpHeader = rcvMsg.Substring(0, splitPos)
         xmlData = rcvMsg.Substring(splitPos + 4, rcvMsg.Length - httpHeader.Length - 4)

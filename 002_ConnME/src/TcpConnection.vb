@@ -61,7 +61,8 @@ Public Class TcpConnection
                 'すべて受信するまでループ
                 '.DataAvailableプロパティや.Availableプロパティは、
                 'まだ受信していないデータがある場合、Trueになる
-            Loop While netStream.DataAvailable
+                '分かれて届く時は、HTTPヘッダとContent-Lengthのバイト数が揃うまで待つ
+            Loop While netStream.DataAvailable OrElse Not IsRcvComplete(ms.ToArray())
 
             'MemoryStreamから受信したデータを取得し、文字列に変換
             Dim resMsg2 As String = GetEncoding().GetString(ms.ToArray)
@@ -84,13 +85,39 @@ Public Class TcpConnection
     End Function
 
     '-------------------------------------------------------------------------------
-    '   機能：エンコード情報を貰う
+    '   機能：受信したデータがHTTPヘッダの終わりとContent-Lengthのバイト数まで揃ったか確認する
+    '   引数：[IN]受信したバイト列
+    '   戻値：True:揃った、False:続きを受信する
+    '-------------------------------------------------------------------------------
+    Private Function IsRcvComplete(rcvBytes As Byte()) As Boolean
+
+        Dim rcvMsg As String = GetEncoding().GetString(rcvBytes)
+        Dim headerEnd As Integer = rcvMsg.IndexOf(vbCrLf & vbCrLf)
+        Dim lenIndex As Integer = rcvMsg.IndexOf("Content-Length: ", StringComparison.OrdinalIgnoreCase)
+
+        'HTTPヘッダの終わりが届いていない
+        If headerEnd = -1 Then
+            Return False
+        End If
+        'Content-Lengthがなければ、HTTPヘッダまでで揃ったと判断
+        If lenIndex = -1 Or lenIndex > headerEnd Then
+            Return True
+        End If
+
+        lenIndex += "Content-Length: ".Length
+        Return rcvBytes.Length >= GetEncoding().GetByteCount(rcvMsg.Substring(0, headerEnd + 4)) + _
+                                  CInt(rcvMsg.Substring(lenIndex, rcvMsg.IndexOf(vbCrLf, lenIndex) - lenIndex))
+
+    End Function
+
+    '-------------------------------------------------------------------------------
+    '   機能：エンコード情報を貰う（HTTPヘッダとXMLデータで宣言するShift-JIS）
     '   引数：無し
     '   戻値：エンコード情報
     '-------------------------------------------------------------------------------
     Private Function GetEncoding() As Encoding
 
-        Dim enc As Encoding = Encoding.UTF8
+        Dim enc As Encoding = Encoding.GetEncoding("Shift_JIS")
 
         Return enc
 

@@ -338,14 +338,17 @@ Public Class Form
     End Sub
 
     Private Sub ChkInputMinDigit()
+        Dim minDigit As Integer
+
         ' Text that is empty or only spaces counts as missing input, not as zero.
         If Len(Me.TxtMinDigit.Text.Trim) = 0 Then
             Me.ErrorProvider.SetError(Me.LblDigit, ERROR_INPUT)
             Me.isMinDigitErr = True
         Else
-            ' Integer.Parse reads the untrimmed text, and only the range 1 to 32 passes. With
-            ' MaxLength 2, for example, "0" and "33" are both flagged as out of range.
-            If MINDIGIT_MIN > Integer.Parse(Me.TxtMinDigit.Text) Or Integer.Parse(Me.TxtMinDigit.Text) > MINDIGIT_MAX Then
+            ' Integer.TryParse reads the untrimmed text, and only a number from 1 to 32 passes. With
+            ' MaxLength 2, for example, "0", "33" and pasted text such as "1a" are all flagged as out
+            ' of range.
+            If Not Integer.TryParse(Me.TxtMinDigit.Text, minDigit) OrElse MINDIGIT_MIN > minDigit Or minDigit > MINDIGIT_MAX Then
                 Me.ErrorProvider.SetError(Me.LblDigit, ERROR_OUTSIDE)
                 Me.isMinDigitErr = True
             Else
