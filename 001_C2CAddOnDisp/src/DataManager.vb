@@ -56,8 +56,8 @@ Public Class DataManager
             If Not System.IO.Directory.Exists(settingsDir) Or _
                 Not System.IO.File.Exists(settingsPath) Then
                 ' A failed write aborts the load and leaves the in-memory settings as they were.
-                If WriteFile(fileName) = "1" Then
-                    Return "1"
+                If WriteFile(fileName) = RET_NG Then
+                    Return RET_NG
                 End If
             End If
 

@@ -1,7 +1,7 @@
 Public Class DialInfo
 
     '定数定義
-    Private Const DIGIT_EXT_MAX As Integer = 4
+    Friend Const DIGIT_EXT_MAX As Integer = 4
     Private Const DIGIT_CO_MAX As Integer = 32
     Private Const DIALATTR_EXT As String = "1"
     Private Const DIALATTR_CO As String = "2"
@@ -51,10 +51,10 @@ Public Class DialInfo
     ''' the digit error and returns 1. An empty or missing number is accepted.
     ''' </summary>
     Public Function SetDialInfo(ByVal toDial As String)
-        Dim result As String = 1
+        Dim result As String = DataManager.RET_NG
         If ChkDialDigit(toDial) Then
             dataMgr.MsgBoxOk(DataManager.MSG_DIAL_DIGIT_ERROR, DataManager.MSG_TITLE)
-            result = 1
+            result = DataManager.RET_NG
         Else
             Me.ToDial.Dial = toDial
             Me.ToDial.DialAttr = GetDialAttribute(Me.ToDial.Dial)
@@ -63,7 +63,7 @@ Public Class DialInfo
             ' unless ReadFile has run.
             Me.FromDial.Dial = dataMgr.appSettings.User.Id
             Me.FromDial.DialAttr = DIALATTR_EXT
-            result = 0
+            result = DataManager.RET_OK
         End If
 
         Return result

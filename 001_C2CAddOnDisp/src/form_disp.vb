@@ -19,7 +19,7 @@ Public Class form_disp
         label_dial.Text = dialstr + MSG_CONFIRMATION
         ' Prefixes are offered only for numbers over 4 characters, the same limit DialInfo uses
         ' for extensions.
-        If dialstr.Length <= 4 Then
+        If dialstr.Length <= DialInfo.DIGIT_EXT_MAX Then
             rb_184.Enabled = False
             rb_186.Enabled = False
         End If

@@ -77,7 +77,7 @@ Public Class AppManager
         xmlMgr = New XmlManager(dataMgr, dialData)
 
         Try
-            If dialData.SetDialInfo(toDial) = DataManager.RET_OK AndAlso server.ServerStart() = "0" Then
+            If dialData.SetDialInfo(toDial) = DataManager.RET_OK AndAlso server.ServerStart() = DataManager.RET_OK Then
                 result = Login()
                 If result = "0" Then
                     result = Request(xmlMgr.CreateRequestClickToCall(), REQ_CLICKTOCALL)
@@ -134,7 +134,7 @@ Public Class AppManager
         Dim xmlData As String = xmlMgr.CreateXmlData(xmlMgr.CreateRequestLogin(), REQ_LOGIN, "", "")
         Dim rcvMsg As String = ""
 
-        If client.SendRequest(headerMgr.CreateHttpHeader(xmlData), xmlData, rcvMsg) <> "0" Then
+        If client.SendRequest(headerMgr.CreateHttpHeader(xmlData), xmlData, rcvMsg) <> DataManager.RET_OK Then
             Return ""
         End If
         Return Send(headerMgr.CreateHttpHeaderAuth(xmlData, rcvMsg), xmlData, cltId, evtId)
@@ -164,7 +164,7 @@ Public Class AppManager
                           ByRef rcvCltId As String, ByRef rcvEvtId As String) As String
         Dim rcvMsg As String = ""
 
-        If client.SendRequest(httpHeader, xmlData, rcvMsg) <> "0" Then
+        If client.SendRequest(httpHeader, xmlData, rcvMsg) <> DataManager.RET_OK Then
             Return ""
         End If
         Return xmlMgr.AnalyzeResponse(Mid(rcvMsg, InStr(rcvMsg, vbCrLf & vbCrLf) + 4), rcvCltId, rcvEvtId)

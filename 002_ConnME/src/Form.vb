@@ -107,10 +107,10 @@ Public Class Form
         dataMgr.appSettings = appSettingsBuf
         ' Only "0" counts as success. Any other result shows the failure message, and the form
         ' closes in both cases.
-        If dataMgr.WriteFile("settingsConnME.config") = "0" Then
-            dataMgr.MsgBoxOk(MSG_WRITEFILE_OK, "主装置通信設定")
+        If dataMgr.WriteFile(DataManager.FILE_CONNME) = DataManager.RET_OK Then
+            dataMgr.MsgBoxOk(MSG_WRITEFILE_OK, DataManager.MSG_TITLE_CONFIG_CONNME)
         Else
-            dataMgr.MsgBoxErr(MSG_WRITEFILE_NG, "主装置通信設定")
+            dataMgr.MsgBoxErr(MSG_WRITEFILE_NG, DataManager.MSG_TITLE_CONFIG_CONNME)
         End If
         Me.Close()
     End Sub
@@ -302,21 +302,21 @@ Public Class Form
             ChkInputIp(i)
         Next
         If (ChkIpInputErr(isIpErr) = True) Or (isPortErr = True) Or (isIdErr = True) Or (isPwErr = True) Then
-            dataMgr.MsgBoxErr(ERROR_SETTING, "主装置通信設定")
+            dataMgr.MsgBoxErr(ERROR_SETTING, DataManager.MSG_TITLE_CONFIG_CONNME)
             ret = True
         ElseIf Len(TxtId.Text.Trim) = 0 Then
             If Len(TxtPw.Text.Trim) = 0 Then
-                dataMgr.MsgBoxErr(ERROR_IDPW, "主装置通信設定")
+                dataMgr.MsgBoxErr(ERROR_IDPW, DataManager.MSG_TITLE_CONFIG_CONNME)
                 isIdErr = True
                 isPwErr = True
                 ret = True
             Else
-                dataMgr.MsgBoxErr(ERROR_ID, "主装置通信設定")
+                dataMgr.MsgBoxErr(ERROR_ID, DataManager.MSG_TITLE_CONFIG_CONNME)
                 isIdErr = True
                 ret = True
             End If
         ElseIf Len(TxtPw.Text.Trim) = 0 Then
-            dataMgr.MsgBoxErr(ERROR_PW, "主装置通信設定")
+            dataMgr.MsgBoxErr(ERROR_PW, DataManager.MSG_TITLE_CONFIG_CONNME)
             isPwErr = True
             ret = True
         Else

@@ -45,22 +45,18 @@ Public Class HttpClient
             ret = "0"
 
         Catch ex As ObjectDisposedException
-            dataMgr.MsgBoxOk("主装置に接続できません。" & vbCrLf & _
-                             "主装置との接続状態を確認してください。", "クリックツーコール")
+            dataMgr.MsgBoxOk(DataManager.MSG_CONN_ERROR, DataManager.MSG_TITLE)
             ret = "1"
         Catch ex As InvalidOperationException
-            dataMgr.MsgBoxOk("主装置に接続できません。" & vbCrLf & _
-                             "主装置との接続状態を確認してください。", "クリックツーコール")
+            dataMgr.MsgBoxOk(DataManager.MSG_CONN_ERROR, DataManager.MSG_TITLE)
             ret = "1"
         Catch ex As SocketException
             'ネットワークエラー
-            dataMgr.MsgBoxOk("主装置に接続できません。" & vbCrLf & _
-                             "主装置との接続状態を確認してください。", "クリックツーコール")
+            dataMgr.MsgBoxOk(DataManager.MSG_CONN_ERROR, DataManager.MSG_TITLE)
             ret = "1"
         Catch ex As Exception
             '例外・エラー
-            dataMgr.MsgBoxOk("主装置に接続できません。" & vbCrLf & _
-                             "主装置との接続状態を確認してください。", "クリックツーコール")
+            dataMgr.MsgBoxOk(DataManager.MSG_CONN_ERROR, DataManager.MSG_TITLE)
             ret = "1"
         Finally
             If Not (stream Is Nothing) Then

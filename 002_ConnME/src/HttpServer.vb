@@ -42,16 +42,13 @@ Public Class HttpServer
                 ret = "0"
             End If
         Catch ex As System.Threading.ThreadStateException
-            dataMgr.MsgBoxOk("PCのポートが使用中です。" & vbCrLf & _
-                             "しばらくしてから再度実施してください。", "クリックツーコール")
+            dataMgr.MsgBoxOk(DataManager.MSG_SOCKET_ERROR, DataManager.MSG_TITLE)
             ret = "1"
         Catch ex As System.OutOfMemoryException
-            dataMgr.MsgBoxOk("PCのポートが使用中です。" & vbCrLf & _
-                             "しばらくしてから再度実施してください。", "クリックツーコール")
+            dataMgr.MsgBoxOk(DataManager.MSG_SOCKET_ERROR, DataManager.MSG_TITLE)
             ret = "1"
         Catch ex As Exception
-            dataMgr.MsgBoxOk("PCのポートが使用中です。" & vbCrLf & _
-                             "しばらくしてから再度実施してください。", "クリックツーコール")
+            dataMgr.MsgBoxOk(DataManager.MSG_SOCKET_ERROR, DataManager.MSG_TITLE)
             ret = "1"
         End Try
 
@@ -116,19 +113,17 @@ Public Class HttpServer
 
             ip = IPAddress.Parse(ipStr)
 
-            Me.listener = New TcpListener(ip, 53001)
+            Me.listener = New TcpListener(ip, DataManager.MYPORT)
             Me.listener.Start()
             Console.WriteLine("リスナを開始しました。")
 
             ret = "0"
 
         Catch ex As SocketException
-            dataMgr.MsgBoxOk("PCのポートが使用中です。" & vbCrLf & _
-                             "しばらくしてから再度実施してください。", "クリックツーコール")
+            dataMgr.MsgBoxOk(DataManager.MSG_SOCKET_ERROR, DataManager.MSG_TITLE)
             ret = "1"
         Catch ex As Exception
-            dataMgr.MsgBoxOk("PCのポートが使用中です。" & vbCrLf & _
-                             "しばらくしてから再度実施してください。", "クリックツーコール")
+            dataMgr.MsgBoxOk(DataManager.MSG_SOCKET_ERROR, DataManager.MSG_TITLE)
             ret = "1"
         End Try
 
@@ -185,11 +180,9 @@ Public Class HttpServer
         Catch ex As ThreadAbortException
             'Threadの解放
         Catch ex As InvalidOperationException
-            dataMgr.MsgBoxOk("PCのポートが使用中です。" & vbCrLf & _
-                             "しばらくしてから再度実施してください。", "クリックツーコール")
+            dataMgr.MsgBoxOk(DataManager.MSG_SOCKET_ERROR, DataManager.MSG_TITLE)
         Catch ex As SocketException
-            dataMgr.MsgBoxOk("PCのポートが使用中です。" & vbCrLf & _
-                             "しばらくしてから再度実施してください。", "クリックツーコール")
+            dataMgr.MsgBoxOk(DataManager.MSG_SOCKET_ERROR, DataManager.MSG_TITLE)
         Finally
             If Not (stream Is Nothing) Then
                 stream.Close()

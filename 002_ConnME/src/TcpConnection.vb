@@ -51,8 +51,7 @@ Public Class TcpConnection
                 '受信バイト数が0のときは接続先が切断した
                 If resSize = 0 Then
                     Console.WriteLine("接続先が切断しました。データを受信できませんでした。")
-                    Me.dataMgr.MsgBoxOk("主装置に接続できません。" & vbCrLf & _
-                                        "主装置との接続状態を確認してください。", "クリックツーコール")
+                    Me.dataMgr.MsgBoxOk(DataManager.MSG_CONN_ERROR, DataManager.MSG_TITLE)
                     Console.ReadLine()
                     Return resMsg
                 End If
@@ -69,8 +68,7 @@ Public Class TcpConnection
             resMsg = resMsg2
 
         Catch ex As Exception
-            Me.dataMgr.MsgBoxOk("主装置に接続できません。" & vbCrLf & _
-                                "主装置との接続状態を確認してください。", "クリックツーコール")
+            Me.dataMgr.MsgBoxOk(DataManager.MSG_CONN_ERROR, DataManager.MSG_TITLE)
             resMsg = ""
         Finally
             'MemoryStreamを閉じる

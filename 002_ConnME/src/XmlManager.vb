@@ -51,7 +51,7 @@ Public Class XmlManager
         Dim retVal As String = ""
         retVal = retVal + "<MsgBody>"
         retVal = retVal + "<KeepAlive>180</KeepAlive>"
-        retVal = retVal + "<Port>" + 53001.ToString() + "</Port>"
+        retVal = retVal + "<Port>" + DataManager.MYPORT.ToString() + "</Port>"
         retVal = retVal + "</MsgBody>"
         Return retVal
     End Function

@@ -99,10 +99,10 @@ Public Class Form
         Me.dataMgr.appSettingsAddOn = Me.appSettingsBuf
         ' Only the string "0" counts as success; any other result shows the failure message. The
         ' dialog closes in both cases.
-        If Me.dataMgr.WriteFile("settingsAddOn.config") = "0" Then
-            Call dataMgr.MsgBoxOk(MSG_WRITEFILE_OK, "アドオン設定")
+        If Me.dataMgr.WriteFile(DataManager.FILE_ADDON) = DataManager.RET_OK Then
+            Call dataMgr.MsgBoxOk(MSG_WRITEFILE_OK, DataManager.MSG_TITLE_CONFIG_ADDON)
         Else
-            Call dataMgr.MsgBoxErr(MSG_WRITEFILE_NG, "アドオン設定")
+            Call dataMgr.MsgBoxErr(MSG_WRITEFILE_NG, DataManager.MSG_TITLE_CONFIG_ADDON)
         End If
         Call Me.Close()
     End Sub
@@ -325,7 +325,7 @@ Public Class Form
         Dim nErr As Boolean = False
 
         If Me.isMinDigitErr Then
-            Call Me.dataMgr.MsgBoxErr(ERROR_SETTING, "アドオン設定")
+            Call Me.dataMgr.MsgBoxErr(ERROR_SETTING, DataManager.MSG_TITLE_CONFIG_ADDON)
             nErr = True
         End If
         Return nErr
