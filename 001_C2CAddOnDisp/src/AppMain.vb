@@ -25,7 +25,7 @@ Public Class AppMain
         If (cmdArgs.Length > 0) Then
 
             Dim dialData As New DialInfo(commonMgr)
-            If dialData.SetDialInfo(CStr(cmdArgs(0))) = "0" Then
+            If dialData.SetDialInfo(cmdArgs(0)) = "0" Then
                 Dim frm As New form_disp()
                 frm.dialstr = CStr(dialData.ToDial.Dial)
                 Application.Run(frm)

@@ -54,11 +54,10 @@ Public Class form_disp
             ' Execution continues after Close, so ConnME.exe is still launched while the form is
             ' closing.
             Me.Close()
-            Dim Pid As Integer
             Dim startInfo As New System.Diagnostics.ProcessStartInfo("ConnME.exe", "ClickToCall" & " " & QuoteArgument(dcsn_dial))
             startInfo.UseShellExecute = False
             startInfo.WindowStyle = System.Diagnostics.ProcessWindowStyle.Normal
-            Pid = System.Diagnostics.Process.Start(startInfo).Id
+            System.Diagnostics.Process.Start(startInfo)
 
         End If
 

@@ -274,7 +274,7 @@ Public Class Form
         Dim userInfo As Settings.UserInfo
 
         For i = 0 To 3
-            ipParts(i) = txt_Ip(i).Text.ToString
+            ipParts(i) = txt_Ip(i).Text
         Next
         appSettingsBuf.IpAddr = ChgIpAddrArrayToStr(ipParts)
         appSettingsBuf.Port = TxtPort.Text
@@ -505,8 +505,8 @@ Public Class Form
     ''' <param name="prm">チェックする値</param>
     ''' <returns></returns>
     ''' <remarks></remarks>
-    Private Function ChkNullOrEmpty(ByVal prm As String) As Object
-        ' Returns a Boolean, typed as Object. It is True for Nothing or a zero-length string.
+    Private Function ChkNullOrEmpty(ByVal prm As String) As Boolean
+        ' True for Nothing or a zero-length string.
         Dim ret As Boolean = False
 
         If prm Is Nothing Then

@@ -82,10 +82,7 @@ Public Class HttpClient
     '-------------------------------------------------------------------------------
     Private Function CombineReqMsg(httpHeader As String, xmlData As String)
 
-        Dim resMsg As String = ""
-        resMsg &= httpHeader & vbCrLf & xmlData
-
-        Return resMsg
+        Return httpHeader & vbCrLf & xmlData
 
     End Function
 
@@ -98,8 +95,6 @@ Public Class HttpClient
     Protected Overridable Sub Dispose(ByVal disposing As Boolean)
         If Not Me.disposedValue Then
             If disposing Then
-                dataMgr = dataMgr
-                tcpConn = tcpConn
             End If
         End If
         Me.disposedValue = True

@@ -22,12 +22,10 @@ Public Class HttpHeaderManager
 
         Dim header As String = ""
         Dim msgLen As String = ""
-        Dim byteCnt As Integer = 0
 
         '送信XMLデータのバイト数を算出する
         '文字列のバイト数を算出
-        byteCnt = Me.GetEncoding().GetBytes(xmlData).Length
-        msgLen = byteCnt.ToString()
+        msgLen = Me.GetEncoding().GetBytes(xmlData).Length.ToString()
 
         '-------------------------------------------------------------------------------
         'HTTPヘッダを付与する
@@ -61,9 +59,7 @@ Public Class HttpHeaderManager
 
         '認証データを作成するにはサーバーの認証要求へ返すMD5で暗号化する必要有り
         Dim authData As String = CreateAuthData(loginResMsg)
-        Dim httpHeader As String = CreateHttpHeader(xmlData, "/login", authData)
-
-        Return httpHeader
+        Return CreateHttpHeader(xmlData, "/login", authData)
 
     End Function
 
@@ -87,9 +83,9 @@ Public Class HttpHeaderManager
 
         Dim digestStr As String = ""
         Dim wwwAuthHeadVal As String
-        Dim wwwAuthIndex As String
+        Dim wwwAuthIndex As Integer
         Dim wwwAuthHead As String
-        Dim wwwAuthCrlfIndex As String
+        Dim wwwAuthCrlfIndex As Integer
         Dim realm As String
         Dim nonce As String
         Dim algorithm As String
@@ -150,8 +146,7 @@ Public Class HttpHeaderManager
     '-------------------------------------------------------------------------------
     Private Function GetEncoding() As Encoding
 
-        Dim enc As Encoding = Encoding.GetEncoding("Shift_JIS")
-        Return enc
+        Return Encoding.GetEncoding("Shift_JIS")
 
     End Function
 
@@ -165,8 +160,8 @@ Public Class HttpHeaderManager
     Private Function getDataValue(data As String, key As String) As String
 
         Dim sValue As String
-        Dim sIndex As String
-        Dim sComma As String
+        Dim sIndex As Integer
+        Dim sComma As Integer
         Dim dataValue As String = ""
 
         '文字列が設定されていないor長さが0なら処理終了
@@ -208,9 +203,7 @@ Public Class HttpHeaderManager
     '-------------------------------------------------------------------------------
     Private Function getNcData(nonce As String)
 
-        Dim ncData As Object = "00000001"
-
-        Return ncData
+        Return "00000001"
 
     End Function
 
@@ -242,11 +235,11 @@ Public Class HttpHeaderManager
                     cnonceValue &= intValue
                 Case 1
                     '大文字アルファベット A~Z
-                    upperChar = ChrW(rdm.Next(0, 26) + CInt(Asc("A")))
+                    upperChar = ChrW(rdm.Next(0, 26) + Asc("A"))
                     cnonceValue &= upperChar
                 Case 2
                     '小文字アルファベット a~z
-                    lowerChar = ChrW(rdm.Next(0, 26) + CInt(Asc("a")))
+                    lowerChar = ChrW(rdm.Next(0, 26) + Asc("a"))
                     cnonceValue &= lowerChar
             End Select
         Next
@@ -280,7 +273,6 @@ Public Class HttpHeaderManager
 
         Dim responseData As String = ""
         Dim tmp As String
-        Dim response1 As String
         Dim digestData1 As String
         Dim digestData2 As String
 
@@ -298,9 +290,7 @@ Public Class HttpHeaderManager
         digestData2 = Me.getDigestData(tmp)
 
         tmp = digestData1 & ":" & nonce & ":" & nc & ":" & cnonce & ":" & qop & ":" & digestData2
-        response1 = Me.getDigestData(tmp)
-
-        responseData = response1
+        responseData = Me.getDigestData(tmp)
 
         Return responseData
 

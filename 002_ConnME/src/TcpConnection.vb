@@ -64,8 +64,7 @@ Public Class TcpConnection
             Loop While netStream.DataAvailable OrElse Not IsRcvComplete(ms.ToArray())
 
             'MemoryStreamから受信したデータを取得し、文字列に変換
-            Dim resMsg2 As String = GetEncoding().GetString(ms.ToArray)
-            resMsg = resMsg2
+            resMsg = GetEncoding().GetString(ms.ToArray)
 
         Catch ex As Exception
             Me.dataMgr.MsgBoxOk(DataManager.MSG_CONN_ERROR, DataManager.MSG_TITLE)
@@ -115,9 +114,7 @@ Public Class TcpConnection
     '-------------------------------------------------------------------------------
     Private Function GetEncoding() As Encoding
 
-        Dim enc As Encoding = Encoding.GetEncoding("Shift_JIS")
-
-        Return enc
+        Return Encoding.GetEncoding("Shift_JIS")
 
     End Function
 

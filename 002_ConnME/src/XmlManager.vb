@@ -118,9 +118,6 @@ Public Class XmlManager
                 retVal = elm.InnerText
 
                 Console.WriteLine(elm.InnerText)
-
-                If (retVal = "1") Then
-                End If
             End If
 
             nodeCltId = xele.GetElementsByTagName("CltId")

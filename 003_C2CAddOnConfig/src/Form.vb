@@ -111,12 +111,8 @@ Public Class Form
         Call Me.Close()
     End Sub
 
-    ''' <summary>
-    ''' KeyPress always supplies KeyPressEventArgs, so this cast holds despite the wider parameter
-    ''' type.
-    ''' </summary>
-    Private Sub TxtMinDigit_KeyPress(ByVal sender As Object, ByVal e As EventArgs) Handles TxtMinDigit.KeyPress
-        Call Me.frmCtrl.NumericInputCtrl(CType(e, System.Windows.Forms.KeyPressEventArgs))
+    Private Sub TxtMinDigit_KeyPress(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyPressEventArgs) Handles TxtMinDigit.KeyPress
+        Call Me.frmCtrl.NumericInputCtrl(e)
     End Sub
 
     ''' <summary>
