@@ -62,7 +62,7 @@ Public Class ConnMETests
 
         WriteConnME("1234")
         StartPbx("1234", 0)
-        Assert.Equal({title & DataManager.MSG_SETTION_ERROR}, CallPbx())
+        Assert.Equal({title & DataManager.MSG_SESSION_ERROR}, CallPbx())
         StopPbx()
 
         Assert.Equal({title & DataManager.MSG_CONN_ERROR}, CallPbx())

@@ -9,7 +9,7 @@ Public Class DataManager
     Public Const MSG_TITLE_CONFIG_ADDON As String = "アドオン設定"
     Public Const MSG_SYSTEM_ERROR As String = "システムエラーが発生しました。" & vbCrLf & "管理者に連絡してください。"
     Public Const MSG_SETTING_ERROR As String = "主装置に接続できません。" & vbCrLf & "設定内容を確認してください。"
-    Public Const MSG_SETTION_ERROR As String = "ご利用可能な接続数をオーバーしています。"
+    Public Const MSG_SESSION_ERROR As String = "ご利用可能な接続数をオーバーしています。"
     Public Const MSG_CONN_ERROR As String = "主装置に接続できません。" & vbCrLf & "主装置との接続状態を確認してください。"
     Public Const MSG_SOCKET_ERROR As String = "PCのポートが使用中です。" & vbCrLf & "しばらくしてから再度実施してください。"
     Public Const MSG_DIAL_DIGIT_ERROR As String = "電話番号が32桁を超えています。"

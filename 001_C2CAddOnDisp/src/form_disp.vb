@@ -13,7 +13,7 @@ Public Class form_disp
     ''' <param name="sender">発生元オブジェクト</param> 
     ''' <param name="e">イベント情報</param> 
     ''' <remarks></remarks>
-    Private Sub Form1_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Me.Load
+    Private Sub form_disp_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Me.Load
 
         '確認メッセージをセット 
         label_dial.Text = dialstr + MSG_CONFIRMATION

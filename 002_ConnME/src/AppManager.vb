@@ -91,7 +91,7 @@ Public Class AppManager
                     dataMgr.MsgBoxOk(DataManager.MSG_SETTING_ERROR, DataManager.MSG_TITLE)
                     result = ""
                 ElseIf result = "2" Then
-                    dataMgr.MsgBoxOk(DataManager.MSG_SETTION_ERROR, DataManager.MSG_TITLE)
+                    dataMgr.MsgBoxOk(DataManager.MSG_SESSION_ERROR, DataManager.MSG_TITLE)
                     result = ""
                 End If
             End If

@@ -214,21 +214,21 @@ Public Class HttpHeaderManager
     '-------------------------------------------------------------------------------
     Private Function getCnonceData()
 
-        Dim numericalValue As Integer
+        Dim charIndex As Integer
         Dim upperChar As Char
         Dim lowerChar As Char
         Dim cnonceValue As String
 
         Dim intValue As Integer
-        Dim chrValue As Integer
+        Dim charKind As Integer
 
         Dim rdm As New Random()
         cnonceValue = ""
 
-        For numericalValue = 0 To 15
-            chrValue = rdm.Next(0, 3)
+        For charIndex = 0 To 15
+            charKind = rdm.Next(0, 3)
 
-            Select Case chrValue
+            Select Case charKind
                 Case 0
                     '0~9の整数
                     intValue = rdm.Next(0, 10)

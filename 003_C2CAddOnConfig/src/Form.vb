@@ -318,13 +318,13 @@ Public Class Form
 
 #Region "入力チェック"
     Private Function ChkInput()
-        Dim nErr As Boolean = False
+        Dim isErr As Boolean = False
 
         If Me.isMinDigitErr Then
             Call Me.dataMgr.MsgBoxErr(ERROR_SETTING, DataManager.MSG_TITLE_CONFIG_ADDON)
-            nErr = True
+            isErr = True
         End If
-        Return nErr
+        Return isErr
     End Function
 
     Private Sub SetFocus()
