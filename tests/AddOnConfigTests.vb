@@ -1,6 +1,6 @@
 Imports C2CAddOnConfig
 
-''' <summary>J4: the add-on settings dialog of C2CAddOnConfig.</summary>
+''' <summary>The add-on settings dialog of C2CAddOnConfig.</summary>
 Public Class AddOnConfigTests
     Private Const TITLE As String = "アドオン設定: "
 

@@ -1,8 +1,8 @@
 Imports ConnME
 
 ''' <summary>
-''' J2: ConnME's click-to-call against the PBX stand-in on 127.0.0.1:53000 (run inside a network
-''' namespace with only loopback up). J3: its PBX connection settings dialog.
+''' ConnME's click-to-call against the PBX stand-in on 127.0.0.1:53000 (run inside a network
+''' namespace with only loopback up), and its PBX connection settings dialog.
 ''' </summary>
 Public Class ConnMETests
     Implements IDisposable

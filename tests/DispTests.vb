@@ -1,6 +1,6 @@
 Imports C2CAddOnDisp
 
-''' <summary>J1: C2CAddOnDisp asks before it hands the number on to ConnME.exe.</summary>
+''' <summary>C2CAddOnDisp asks before it hands the number on to ConnME.exe.</summary>
 Public Class DispTests
     Private ReadOnly started As String
 
